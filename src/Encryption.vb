@@ -134,9 +134,10 @@ Public Class Encryption
 
         Try
 
-            Dim tmpStream As FileStream = New FileStream(pathToEncryptedPackage, FileMode.Open)
+            Using tmpStream As FileStream = New FileStream(pathToEncryptedPackage, FileMode.Open)
 
-            Return decryptfiles(tmpStream, getRijndaelKey(sku))
+                Return decryptfiles(tmpStream, getRijndaelKey(sku))
+            End Using
         Catch ex As Exception
             log.Info(ex.Message)
             Return Nothing
@@ -313,8 +314,9 @@ Public Class Encryption
                     If count > 0 Then decompressedmemoryStream.Write(buffer, 0, count) Else Exit Do
                 Loop
             Catch ex As Exception
-                ' Note: ignore stream end error - until we actually check the downloaded length against the content-length header this is ok
+                ' Note: bytes that can't be read to their end as gzip come back unchanged
                 log.Info(ex.Message)
+                decompressedmemoryStream.SetLength(0)
                 zippedInputMemoryStream.Seek(0, SeekOrigin.Begin)
                 decompressedmemoryStream.Write(zippedInputMemoryStream.ToArray, 0, zippedInputMemoryStream.ToArray.Length)
                 decompressedmemoryStream.Seek(0, SeekOrigin.Begin)
@@ -385,7 +387,7 @@ Public Class Encryption
             For i = 1 To Len(strText)
                 If Asc(Mid(strText, i, 1)) < 128 Then
                     iChar = Asc(Mid(strText, i, 1)) + 128
-                ElseIf Asc(Mid(strText, i, 1)) > 128 Then
+                ElseIf Asc(Mid(strText, i, 1)) >= 128 Then
                     iChar = Asc(Mid(strText, i, 1)) - 128
                 End If
                 Mid(strText, i, 1) = Chr(iChar)

@@ -97,6 +97,9 @@ Public Class EncryptionTests
     <Fact>
     Public Sub BytesThatAreNotGzipComeBackUnchanged()
         Assert.Equal(plain, encryption.decompressBytes(plain))
+        Dim compressed As Byte() = encryption.compressBytes(Enumerable.Range(0, 5000).Select(Function(i) CByte(i * i Mod 251)).ToArray())
+        Dim truncated As Byte() = compressed.Take(compressed.Length - 8).ToArray()
+        Assert.Equal(truncated, encryption.decompressBytes(truncated))
     End Sub
 
 End Class
