@@ -259,13 +259,13 @@ Public Class Encryption
             Dim rijndaelCipher As Rijndael = Rijndael.Create
             log.Debug("created rij")
             Dim plainbytes() As Byte = Encoding.Unicode.GetBytes(plaintext)
-            Dim PlainMs As New MemoryStream
-            Dim cs As CryptoStream = New CryptoStream(PlainMs, rijndaelCipher.CreateEncryptor(getRijndaelKey, byteIV), CryptoStreamMode.Write)
+            Dim outputStream As New MemoryStream
+            Dim cs As CryptoStream = New CryptoStream(outputStream, rijndaelCipher.CreateEncryptor(getRijndaelKey, byteIV), CryptoStreamMode.Write)
             log.Debug("created encrypted stream")
             cs.Write(plainbytes, 0, plainbytes.Length)
             cs.FlushFinalBlock()
             log.Debug("about to convert to base64string and return")
-            Return Convert.ToBase64String(PlainMs.ToArray)
+            Return Convert.ToBase64String(outputStream.ToArray)
         Catch ex As Exception
             log.Info(ex.Message)
             Return Nothing
@@ -345,8 +345,8 @@ Public Class Encryption
                 If length > 0 Then ms.Write(buffer, 0, length) Else Exit Do
             Loop
             fstr.Close()
-            Dim unencrypted() As Byte = ms.ToArray
-            Return compressBytes(unencrypted)
+            Dim uncompressed() As Byte = ms.ToArray
+            Return compressBytes(uncompressed)
         Catch ex As Exception
             log.Info(ex.Message)
             Return Nothing
