@@ -182,7 +182,7 @@ Public Class Encryption
                 Dim temp As MemoryStream = New MemoryStream
                 Dim bufferLen As Integer = 2048
                 Dim count As Integer = 0
-                Dim buffer() As Byte = New Byte(2048) {}
+                Dim buffer() As Byte = New Byte(bufferLen) {}
 
                 If decryptStream Is Nothing Then log.Info("decryptStream is nothing")
                 If decryptStream.CanSeek Then decryptStream.Seek(0, SeekOrigin.Begin)
