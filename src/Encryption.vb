@@ -96,8 +96,7 @@ Public Class Encryption
             Dim ms As MemoryStream = CType(Me.decryptfiles(pathToEncryptedPackage, sku), MemoryStream)
 
             ms.Seek(0, SeekOrigin.Begin)
-            Dim unencryptedBytes() As Byte = ms.ToArray
-            Return unencryptedBytes
+            Return ms.ToArray
         Catch ex As Exception
             log.Info(ex.Message)
             Return Nothing
@@ -115,8 +114,7 @@ Public Class Encryption
             Dim documentStream As MemoryStream = CType(decryptfiles(packageStream, keyToDecryptWith), MemoryStream)
             packageStream.Close()
 
-            Dim unencryptedBytes() As Byte = documentStream.ToArray
-            Return unencryptedBytes
+            Return documentStream.ToArray
 
 
         Catch ex As Exception
