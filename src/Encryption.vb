@@ -299,7 +299,7 @@ Public Class Encryption
 
             zippedInputMemoryStream.Seek(0, SeekOrigin.Begin)
 
-            Dim gzs As ICSharpCode.SharpZipLib.GZip.GZipInputStream = New ICSharpCode.SharpZipLib.GZip.GZipInputStream(zippedInputMemoryStream)
+            Dim gzs As GZipInputStream = New GZipInputStream(zippedInputMemoryStream)
 
             Dim decompressedmemoryStream As MemoryStream = New MemoryStream()
 
